@@ -16,10 +16,6 @@ Module BigNumber
     Private f As Long '経過時間
 #End Region
 
-    Public Numa() As Long '左辺
-    Public Numb() As Long '右辺
-    Public Numc() As Long '第一変数と第二変数を加算・減算・乗算した結果を格納
-
     Public Sub Junnretsu()
 
         Num_keta = 2505 '第一、二変数の桁数の代入

@@ -14,10 +14,6 @@ Partial Module BigNumber
     Public pm_b As String 'Numbの正負符号
     Public Ca(11000) As Integer '計算回数
 
-
-    '時間を取得するAPI
-    Private Declare Function timeGetTime Lib "winmm.dll" () As Long
-
     '
     '   【底を指定した対数】
     '
