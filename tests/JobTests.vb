@@ -21,6 +21,9 @@ Public Class JobTests
     End Sub
 
     Public Sub Pi()
+        For Each cache In {"Pai_10000.dat", "arctan5_16.dat", "arctan239_4.dat"}
+            File.Delete(DataFile(cache))
+        Next
         Near(Press(Form.Button6, ""), "3.1415926535897932384626433")
     End Sub
 

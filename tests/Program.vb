@@ -4,19 +4,20 @@ Module Program
     Friend Messages As New List(Of String)
 
     <STAThread>
-    Function Main() As Integer
+    Function Main(ByVal args() As String) As Integer
         ' Mono は HOME を起動時に読むので、新しいフォルダーを HOME にして自分を起動し直す
         If Environment.GetEnvironmentVariable("BIGNUMBERS_TEST_HOME") Is Nothing Then
             Dim home = Path.Combine(Path.GetTempPath(), "bignumbers-tests-" & Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(home)
             Dim start As New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName,
-                                              """" & Reflection.Assembly.GetExecutingAssembly().Location & """")
+                                              """" & Reflection.Assembly.GetExecutingAssembly().Location & """ " & String.Join(" ", args))
             start.UseShellExecute = False
             start.EnvironmentVariables("HOME") = home
             start.EnvironmentVariables("BIGNUMBERS_TEST_HOME") = home
             start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
             Using child = Process.Start(start)
                 child.WaitForExit()
+                Directory.Delete(home, True)
                 Return child.ExitCode
             End Using
         End If
@@ -26,7 +27,8 @@ Module Program
         closer.Start()
 
         Dim passed, failed As Integer
-        For Each t In GetType(Program).Assembly.GetTypes().Where(Function(c) c.Name.EndsWith("Tests"))
+        ' 引数があれば、その名前を含むクラスのテストだけを走らせる
+        For Each t In GetType(Program).Assembly.GetTypes().Where(Function(c) c.Name.EndsWith("Tests") AndAlso (args.Length = 0 OrElse c.Name.Contains(args(0)))).OrderBy(Function(c) c.Name)
             For Each m In t.GetMethods(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly).OrderBy(Function(x) x.MetadataToken)
                 Try
                     Messages.Clear()
@@ -83,6 +85,11 @@ Module Program
             Throw New Exception("got " & actual & ", expected " & expected)
         End If
     End Sub
+
+    ' HOME（Personal フォルダー）の中のファイル
+    Function DataFile(ByVal name As String) As String
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), name)
+    End Function
 
     ' 円周率を計算しておく（度の計算は Pai_10000.dat を読む）
     Sub ComputePi(Optional ByVal digits As String = "40")
