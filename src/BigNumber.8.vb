@@ -216,7 +216,8 @@ Partial Module BigNumber
             wararest = Ca(0)
             If keta_a > Ca(0) Then ketairest = keta_a - Ca(0)
         Else
-            ketairest = keta_a
+            ' 小数点の後の 0 が最初の組に押し込む桁も数える
+            ketairest = keta_a + (Math.Abs(Ca(0)) Mod 4)
         End If
 
         k = wararest
