@@ -105,6 +105,12 @@ Partial Module BigNumber
                 sm2(1) = sm4 : sm2(0) = 1
                 t0 = 1
                 Jyouzan(sm2, b, sm3, t0, ktb, t1)
+                ' A window that starts with a zero group is as long as a product of ktb groups, so
+                ' the product gets the same leading zero group before the two are compared.
+                If sm1(1) = 0 And t1 = ktb Then
+                    For i1 = t1 To 1 Step -1 : sm3(i1 + 1) = sm3(i1) : Next
+                    sm3(1) = 0 : sm3(0) = ktb + 1 : t1 = ktb + 1
+                End If
                 pm_c = ""
                 Gensan(sm1, sm3, sm2, t2, t1, t0, pm_c)
                 If pm_c = "-" Then
@@ -126,6 +132,7 @@ tt:
         pm_c = ""
         '---------Hashi_kesu
         m1(0) = Yu_keta
+        Ketaseiri(c, m1)
         HashiSeiri(c, m1)
         ktc = m1(0)
     End Sub

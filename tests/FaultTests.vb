@@ -4,4 +4,10 @@ Public Class FaultTests
     Public Sub FractionInputKeepsItsLastGroup()
         Near(Press(Form.Button1, "2", "0.0009157", "40"), "2.0009157", 0D)
     End Sub
+
+    ' Warizan_B: 商の組を繰り上げ、先頭が 0 の組の窓で試しの商を大きく取りすぎない
+    Public Sub DivisionGroups()
+        Near(Press(Form.Button4, "0.055346", "33897.53208", "40"), "0.0000016327442325116902728", 0.000000000000000000000001D)
+        Near(Press(Form.Button4, "282.7362017209162", "3.141592653589", "24"), "89.997728189844839854284376", 0.000000000000001D)
+    End Sub
 End Class
