@@ -50,6 +50,7 @@ Partial Module BigNumber
         Dim ss As Integer, t1 As Long, s1 As Integer, s2 As Integer, t2 As Long, t0 As Long, d1 As Double
         Dim m1(1) As Integer
         Init_c(c)
+        ktc = 0
         kt0 = Yu_keta + 1
         For i1 = kta + 1 To kt0
             a(i1) = Nothing

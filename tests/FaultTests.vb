@@ -10,4 +10,10 @@ Public Class FaultTests
         Near(Press(Form.Button4, "0.055346", "33897.53208", "40"), "0.0000016327442325116902728", 0.000000000000000000000001D)
         Near(Press(Form.Button4, "282.7362017209162", "3.141592653589", "24"), "89.997728189844839854284376", 0.000000000000001D)
     End Sub
+
+    ' Warizan_B: 前のジョブの答えの長さで割り算を止めない
+    Public Sub DivisionAfterLongerJob()
+        Press(Form.Button4, "1", "7", "40")
+        Near(Press(Form.Button4, "1", "7", "24"), "0.1428571428571428571428571", 0.00000000000000000001D)
+    End Sub
 End Class
