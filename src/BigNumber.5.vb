@@ -60,6 +60,7 @@ Partial Module BigNumber
             Jyouzan(Numa, Novn, Novx, keta_na, Norn_keta, digitXN_low)
 
             Val_copy(Novx, Numa, digitXN_low, keta_na)
+            Numa(keta_na + 1) = Nothing
 
             Gyousuu = Gyousuu + 1
         End If
@@ -90,6 +91,9 @@ Partial Module BigNumber
         Norm(1) = Numb(1) * 2
         digitN = 1
         Norm(0) = 1
+        NorxNovn(0) = digitN
+        Ketaseiri(Norm, NorxNovn)
+        digitN = NorxNovn(0)
 
         If (ketabun = 1) Then
             Novn(1) = Numa(1) - Numb(1) * Numb(1)
@@ -192,6 +196,9 @@ Partial Module BigNumber
             digitN = NorxNovn(0)
         Next
 
+        NorxNovn(0) = keta
+        Ketaseiri(Numb, NorxNovn)
+        keta = NorxNovn(0)
         If Yu = 1 Then
             Novn(0) = 0
             Novn(1) = 1000

@@ -16,4 +16,11 @@ Public Class FaultTests
         Press(Form.Button4, "1", "7", "40")
         Near(Press(Form.Button4, "1", "7", "24"), "0.1428571428571428571428571", 0.00000000000000000001D)
     End Sub
+
+    ' Root: 根の 2 倍と根の組の繰り上げ、100 倍した被開平数の後ろの組
+    Public Sub SquareRootCarries()
+        Near(Press(Form.Button5, "99999999", "", "40"), "9999.9999499999998749999993", 0.0000000000000001D)
+        Near(Press(Form.Button5, "33482.97227", "", "40"), "182.98353005120433515895697", 0.0000000000000001D)
+        Near(Press(Form.Button5, "334829722.7", "", "40"), "18298.353005120433515895697", 0.00000000000001D)
+    End Sub
 End Class
