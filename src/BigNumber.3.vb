@@ -232,6 +232,7 @@ c_16:
         Dim a2(6000), mika(6000) As Long
         Dim keta_mika As Integer
         Dim a_4(6000), a1(6000) As Long
+        Dim wa_fugo As String = "+" '和の符号
 
         yu_ketahosei = Yu_keta + 2
         If KAKUDO = "D" Then Yu_keta = Yu_keta + 1
@@ -276,10 +277,13 @@ c_16:
                 FastDevide(a2, a1, a_4, keta_hozon, kotae, mika_tyouhen, yu_ketahosei)
                 Val_copy(a_4, a2, mika_tyouhen, keta_hozon)
             Next
-            If k Mod 2 = 1 Then
+            ' A term of the sum's own sign adds to its size; any other is taken away, and the sum
+            ' changes sign when the term is the larger.
+            If (k Mod 2 = 1) = (wa_fugo = "+") Then
                 Kasan(Xm, a_4, Xm, keta_xm, mika_tyouhen, keta_xm)
             Else
                 Gensan(Xm, a_4, Xm, keta_xm, mika_tyouhen, keta_xm, pm_c)
+                If pm_c = "-" Then wa_fugo = If(wa_fugo = "+", "-", "+")
             End If
             '  c<<0 nara  kuriage wo toru
             serf_sin_cos(0) = keta_xm
@@ -289,6 +293,7 @@ c_16:
             If keta_atai >= yu_ketahosei Then Exit Do
             k = k + 1
         Loop
+        pm_c = wa_fugo
         If KAKUDO = "D" Then Yu_keta = Yu_keta - 1
         keta_xm = Yu_keta
     End Sub

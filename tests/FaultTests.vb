@@ -23,4 +23,11 @@ Public Class FaultTests
         Near(Press(Form.Button5, "33482.97227", "", "40"), "182.98353005120433515895697", 0.0000000000000001D)
         Near(Press(Form.Button5, "334829722.7", "", "40"), "18298.353005120433515895697", 0.00000000000001D)
     End Sub
+
+    ' Sin_cal: 和が負になっても符号を保つ（x > √2）
+    Public Sub CosineAndTangentPastSqrt2()
+        Radians()
+        Near(Press(Form.Button15, "1.5"), "0.0707372016677029100881898")
+        Near(Press(Form.Button16, "1.4982"), "13.750594338750908996", 0.00000000000001D)
+    End Sub
 End Class
