@@ -88,6 +88,7 @@ Partial Module BigNumber
             kak_ba = 1
             Warizan_B(W, Xc, Wa, kak_ba, keta_xc, kak_na, Yu_keta)
             Val_copy(Wa, Xc, kak_na, kak_ba)
+            pm_c = "+"
         End If
 
     End Sub

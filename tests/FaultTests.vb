@@ -30,4 +30,9 @@ Public Class FaultTests
         Near(Press(Form.Button15, "1.5"), "0.0707372016677029100881898")
         Near(Press(Form.Button16, "1.4982"), "13.750594338750908996", 0.00000000000001D)
     End Sub
+
+    ' Ruijo_cal: a < 1 でも答えは正
+    Public Sub PowerOfFractionIsPositive()
+        Near(Press(Form.Button12, "0.5", "0.5", "20"), "0.7071067811865475244008443", 0.000000000000001D)
+    End Sub
 End Class
