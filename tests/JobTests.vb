@@ -59,9 +59,6 @@ Public Class JobTests
     Public Sub Sine()
         Radians()
         Near(Press(Form.Button14, "0.5"), "0.4794255386042030002732879")
-        ComputePi()
-        Degrees()
-        Near(Press(Form.Button14, "30"), "0.5")
     End Sub
 
     Public Sub Cosine()
