@@ -71,7 +71,7 @@ Partial Class BigForm
         Me.TextBox1.Location = New System.Drawing.Point(12, 24)
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.Size = New System.Drawing.Size(610, 180)
-        Me.TextBox1.TabIndex = 20
+        Me.TextBox1.TabIndex = 21
         '
         'Label2
         '

@@ -195,7 +195,6 @@ c_16:
     Public Sub Tan_cal(ByVal Xm, ByRef Xn, ByVal keta_xm, ByRef keta_xn, ByVal Yu_keta)
         Dim keta_c, keta_s, yu_keta_h As Integer
         Dim c_hozon(6000), c(6000) As Long
-        Dim serf_sin_cos(1) As Integer
         Dim KAKUDO1 As String
 
         KAKUDO1 = "R"
@@ -220,7 +219,6 @@ c_16:
         Sin_cal(Xm, c, keta_xm, keta_c, Yu_keta, "S")
         Sin_cal(Xm, c_hozon, keta_xm, keta_s, Yu_keta, "C")
         Warizan_B(c, c_hozon, Xn, keta_c, keta_s, keta_xn, Yu_keta)
-        serf_sin_cos(0) = keta_xn : Ketaseiri(Xn, serf_sin_cos) : keta_xn = serf_sin_cos(0)
         If KAKUDO1 = "D" Then KAKUDO = "D"
         Yu_keta = Yu_keta - 5
         keta_xn = Yu_keta
