@@ -41,11 +41,10 @@ Partial Module BigNumber
         End If
 
         If Numa(0) > 0 Then
-            ' Result exponent is half the input exponent, rounded up for positive exponents and
-            ' down for negative ones.
+            ' Result exponent is half the input exponent, rounded up.
             Joujougyousuu = Int((Numa(0) + 1) / 2)
         Else
-            Joujougyousuu = Int(Math.Abs(Numa(0)) / 2)
+            Joujougyousuu = -Int(Math.Abs(Numa(0)) / 2)
         End If
 
 

@@ -24,6 +24,11 @@ Public Class FaultTests
         Near(Press(Form.Button5, "334829722.7", "", "40"), "18298.353005120433515895697", 0.00000000000001D)
     End Sub
 
+    ' Root: 小数点の後に 0 の組がある数の根は、指数も負のまま
+    Public Sub SquareRootOfSmallNumber()
+        Near(Press(Form.Button5, "0.000000000002"), "0.0000014142135623730950488", 0.000000000000000000000001D)
+    End Sub
+
     ' Sin_cal: 和が負になっても符号を保つ（x > √2）
     Public Sub CosineAndTangentPastSqrt2()
         Radians()
