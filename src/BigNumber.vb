@@ -59,7 +59,7 @@ Partial Module BigNumber
         'keta_xa >= keta_xb
         Dim c As String
         Dim kak_ba, kak_na As Integer
-        Dim W(600), Wa(6000) As Long
+        Dim W(6000), Wa(6000) As Long
 
         ' When every limb of Xb is an integer limb, the exponent has no fraction and the
         ' repeated-squaring path is used.
@@ -87,7 +87,7 @@ Partial Module BigNumber
             W(1) = 1
             kak_ba = 1
             Warizan_B(W, Xc, Wa, kak_ba, keta_xc, kak_na, Yu_keta)
-            Val_copy(Wa, Xc, kak_na, kak_ba)
+            Val_copy(Wa, Xc, kak_na, keta_xc)
             pm_c = "+"
         End If
 

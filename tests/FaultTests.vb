@@ -36,8 +36,14 @@ Public Class FaultTests
         Near(Press(Form.Button16, "1.4982"), "13.750594338750908996", 0.00000000000001D)
     End Sub
 
-    ' Ruijo_cal: a < 1 でも答えは正
+    ' Ruijo_cal: a < 1 でも答えは正で、長さは逆数のもの
     Public Sub PowerOfFractionIsPositive()
         Near(Press(Form.Button12, "0.5", "0.5", "20"), "0.7071067811865475244008443", 0.000000000000001D)
+        Near(Press(Form.Button12, "0.25", "0.5", "20"), "0.5", 0.000000000000001D)
+    End Sub
+
+    ' Ruijo_cal: 600 組を超える小数の指数も受け取る
+    Public Sub PowerWithLongExponent()
+        Near(Press(Form.Button12, "2", "1." & New String("0"c, 2500) & "1", "8"), "2", 0.001D)
     End Sub
 End Class
