@@ -43,6 +43,12 @@ Partial Module BigNumber
             Exit Sub
         End If
 
+        '0の時（項がすべて 0 で収束の判定に届かない）
+        If Xm(1) = 0 Then
+            Xn(0) = 1 : Xn(1) = 1 : keta_xn = 1
+            Exit Sub
+        End If
+
         'ベクトルの初期化
         C1(0) = 1
         y = 1

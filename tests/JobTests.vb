@@ -41,6 +41,7 @@ Public Class JobTests
 
     Public Sub Exponential()
         Near(Press(Form.Button10, "2"), "7.3890560989306502272304274")
+        Check(Press(Form.Button10, "0") = "1", "e^0 gave " & Form.TextBox1.Text)
     End Sub
 
     Public Sub NaturalLog()
