@@ -163,8 +163,9 @@ Partial Module BigNumber
         pm_d = "+"
         pm_c = "+"
 
-        If keta_xn = 0 Or (keta_xn = 1 And Xn(1) = 0) Then
+        If keta_xn = 0 Or Xn(1) = 0 Then
             Error_dame(5)
+            Exit Sub
         End If
         If keta_xn = 1 And Xn(1) = 1 And Xn(0) = 1 Then
             Xc(0) = 1 : Xc(1) = 0

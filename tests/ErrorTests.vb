@@ -8,10 +8,11 @@ Public Class ErrorTests
     Public Sub WrongNumbers()
         Press(Form.Button1, "abc", "2")
         Said("入力できる数は正の整数または小数だけです！")
-        Press(Form.Button4, "1", "0")
+        Press(Form.Button4, "1.5", "0")
         Said("0では割れません！")
+        ' ln 0 は前の a の組数によらず、知らせたところで止まる
         Press(Form.Button11, "0")
-        Said("正しく入力してください！")
+        Check(Messages.SequenceEqual({"正しく入力してください！"}), "messages: " & String.Join(" | ", Messages))
     End Sub
 
     Public Sub WrongCounts()
