@@ -10,7 +10,7 @@ Module BigNumber
     Public pm_c As String '答えの符号の表示用
     Public Yu_keta As Integer '有効桁数
 #Region "時間制御"
-    Private Declare Function timeGetTime Lib "winmm.dll" () As Long '時間測定関数
+    Private Declare Function timeGetTime Lib "winmm.dll" () As Integer '時間測定関数
 
     Private d As Long '経過時間
     Private f As Long '経過時間

@@ -201,7 +201,7 @@ c_16:
         ' Extra guard digits are removed again before returning.
         yu_keta_h = Yu_keta + 2 : Yu_keta = Yu_keta + 5
         pm_c = "+"
-        DR_hantei(c, keta_c, pm_c)
+        DR_hantei(Xm, keta_xm, pm_c)
         If pm_c = "-" Then Exit Sub
         If KAKUDO = "D" Then
             ' tan is sin/cos, and cos is zero at 90 degrees.

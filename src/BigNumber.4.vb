@@ -28,8 +28,8 @@ Partial Module BigNumber
             If n2 < 10000 Then
                 i2(0) = 1 : i2(1) = n2 : nn2 = 1                         ' i2( ) = n2 = 2*nn-1
             Else
-                i2(0) = 2 : nn2 = 2                                     ' ※有効桁数が20桁を超えると正しい
-                i2(1) = Int(n2 / 10000) : i2(2) = n2 - i2(1)            ' 　答えが出ません。
+                i2(0) = 2 : nn2 = 2
+                i2(1) = Int(n2 / 10000) : i2(2) = n2 - i2(1) * 10000
             End If
 
             FastDevide(X1, i2, k1, keta, nn2, keta_k1, Y_keta)          ' k1 = X1 / n2 の計算

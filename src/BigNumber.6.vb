@@ -171,7 +171,7 @@ tt:
         Next
         If shou2 = 0 Then
         Else
-            For aa = m1(0) To 2 Step -1
+            For aa = m1(0) To 1 Step -1
                 c(aa + 1) = c(aa)
             Next
             c(1) = shou2 : m1(0) = m1(0) + 1
