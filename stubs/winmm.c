@@ -1,6 +1,6 @@
 /*
  * Stand-in for the Windows DLL winmm.dll, which Mono cannot load on Linux.
- * It exports only timeGetTime, which Sokutei (BigNumber.10.vb) calls through
+ * It exports only timeGetTime, which Sokutei (BigNumber.Jobs.vb) calls through
  * its Declare to time each job: milliseconds from a monotonic clock, as a
  * 32-bit value like the Windows function (the Declare's "As Integer").
  * The build compiles it to libwinmm.so beside BigNumbers.exe.
