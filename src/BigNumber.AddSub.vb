@@ -319,7 +319,7 @@ Partial Module BigNumber
                 c(i + 1) = c(i)
             Next i
 
-            c(2) = Int(c(1) - w * 10000)
+            c(2) = c(1) - w * 10000
             c(1) = w
             ktc(0) = ktc(0) + 1
             c(0) = c(0) + 1

@@ -180,7 +180,7 @@ Module BigNumber
 
         ' Milliseconds to seconds, e.g. d=1000 and f=3500 give 2.5秒.
         Dim K As Single = (f - d) / 1000
-        BigForm.Label6.Text = Microsoft.VisualBasic.Str(K) & "秒"
+        BigForm.Label6.Text = Str(K) & "秒"
     End Sub
     ''' <summary>
     ''' e is untyped, so each code matches as either a number or a string; any other code shows the

@@ -25,7 +25,7 @@ Partial Module BigNumber
         shou2 = 0
         For aa = 1 To kt0 + 1
             shou1 = Int((amari1 + a(aa)) / shou3)
-            amari = Int(amari1 + a(aa) - shou1 * shou3)
+            amari = amari1 + a(aa) - shou1 * shou3
             shou2 = shou2 + 1
             c(aa) = CLng(shou1)
             ' The remainder carries into the next group, e.g. 1 / 7 leaves 1, so the next step
@@ -181,7 +181,7 @@ tt:
         ' A leading group above 9999 is split, e.g. 12345 becomes 1 and 2345, and the exponent
         ' rises by one.
         If c(1) > 9999 Then
-            amari1 = Int(c(1) / 10000) : c(1) = Int(c(1) - amari1 * 10000) : m1(0) = m1(0) + 1 : c(0) = c(0) + 1
+            amari1 = Int(c(1) / 10000) : c(1) = c(1) - amari1 * 10000 : m1(0) = m1(0) + 1 : c(0) = c(0) + 1
             For aa = m1(0) To 2 Step -1
                 c(aa) = c(aa - 1)
             Next
