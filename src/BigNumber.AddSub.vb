@@ -7,7 +7,6 @@ Partial Module BigNumber
         Dim pta, ptb, i, c1 As Integer
         Dim w As Long
         Dim daiteika As Byte
-        Dim keta(1) As Integer
         Dim kta, ktb, pka, pkb, pm_pa, pm_pb, keta_pa, keta_pb, psan As Integer
 
         kta = tta

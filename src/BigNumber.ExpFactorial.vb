@@ -15,7 +15,6 @@ Partial Module BigNumber
         Dim Yux_keta As Integer
         Dim keta_yux As Integer
         Dim X_keta As Integer
-        Dim j As Integer
         Dim m As Long
         Dim y As Integer
         Dim y_keta As Integer
@@ -53,7 +52,6 @@ Partial Module BigNumber
         C1(0) = 1
         y = 1
         m = 2
-        j = 0
         ofset = 0
 
         ' The sum starts as 1 + x, the first two series terms, so the loop adds x^m/m! from m = 2.
@@ -103,7 +101,6 @@ Partial Module BigNumber
         Dim y As Integer
         Dim keta_y As Integer
         Dim xX As Integer
-        Dim x2 As Integer
         Dim x_keta As Integer
         Dim sy_keta As Integer
         Dim my1() As Long
@@ -146,7 +143,6 @@ Partial Module BigNumber
             y = 1
             my3(0) = 1
             keta_y = 1
-            x2 = 0
             x_keta = 0
             Do
                 For x = x1 To 2 Step -1

@@ -288,13 +288,11 @@ Partial Module BigNumber
     Sub Yobikomi(ByRef Xa, ByRef keta, ByVal File_name)
         Dim i As Integer
         Dim fn As Integer
-        Dim moji As String
 
         File_name = FL_DR & File_name
         fn = FreeFile()
         FileOpen(fn, File_name, OpenMode.Input)
         i = 0
-        moji = ""
         While Not EOF(fn)
             Input(fn, Xa(i))
             i = i + 1

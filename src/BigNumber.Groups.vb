@@ -183,12 +183,10 @@ Partial Module BigNumber
     End Sub
 
     Public Sub Goketa_henkan(ByVal moji, ByRef a, ByRef keta) '４桁変換の為に
-        Dim i, j, k, soeta, wara, ketai, wararest, ketairest, nagasa As Integer
-        Dim mojimoji, hako As String
+        Dim i, j, k, soeta, wara, ketai, wararest, ketairest As Integer
+        Dim mojimoji As String
         mojimoji = Trim(moji)
-        hako = 0
 
-        nagasa = Len(Trim(mojimoji))
 
         ' This fills the module-level Ca and keta_a.
         Byte_henkan(mojimoji, Ca, keta_a)

@@ -1,10 +1,9 @@
 Partial Module BigNumber
 
     Public Sub FastDevide(ByVal a As Object, ByVal b As Object, ByRef c As Object, ByVal keta_a As Object, ByVal keta_b As Object, ByRef keta_c As Object, ByVal Yu_keta As Object)
-        Dim aa As Integer, shou1 As Double, amari As Double, shou2 As Integer, shou3 As Long, amari1 As Long
+        Dim aa As Integer, shou1 As Double, amari As Double, shou3 As Long, amari1 As Long
         Dim kt As Integer, kt0 As Integer, i1 As Integer
         Dim mm(1) As Integer
-        Dim bb(20010) As Long
         Init_c(c)
         ' Groups past the dividend become Nothing, which counts as zero in the division.
         kt0 = Yu_keta + 1
@@ -19,14 +18,11 @@ Partial Module BigNumber
         If keta_b = 1 Then shou3 = b(1)
         If shou3 = 0 Then Error_dame(0) : Exit Sub
         kt = a(0) - b(0) + 1
-        shou2 = kt0
         If keta_b = 2 Then kt = kt + 1
         amari1 = 0
-        shou2 = 0
         For aa = 1 To kt0 + 1
             shou1 = Int((amari1 + a(aa)) / shou3)
             amari = amari1 + a(aa) - shou1 * shou3
-            shou2 = shou2 + 1
             c(aa) = CLng(shou1)
             ' The remainder carries into the next group, e.g. 1 / 7 leaves 1, so the next step
             ' divides 10000.
@@ -44,10 +40,9 @@ Partial Module BigNumber
     End Sub
 
     Public Sub Warizan_B(ByVal a As Object, ByVal b As Object, ByRef c As Object, ByVal kta As Object, ByVal ktb As Object, ByRef ktc As Object, ByVal Yu_keta As Object)
-        Dim y1 As Long
         Dim sm1(6000) As Long, sm2(6000) As Long, sm3(6000) As Long, sm4 As Long, sm5 As Long
         Dim i1 As Integer, aa As Long, sa As Integer, sb As Integer, y As Double, kt0 As Integer
-        Dim ss As Integer, t1 As Long, s1 As Integer, s2 As Integer, t2 As Long, t0 As Long, d1 As Double
+        Dim t1 As Long, s1 As Integer, s2 As Integer, t2 As Long, t0 As Long, d1 As Double
         Dim m1(1) As Integer
         Init_c(c)
         ktc = 0
@@ -56,10 +51,8 @@ Partial Module BigNumber
             a(i1) = Nothing
         Next
         sa = kta : sb = ktb
-        y1 = b(0)
         '-----b(1,0)==0 dame!!!
         c(0) = a(0) - b(0) + 1
-        ss = kt0
         d1 = b(1) + b(2) * 0.0001
         If ktb = 1 Then d1 = b(1)
         If d1 = 0 Then Error_dame(0) : Exit Sub

@@ -77,7 +77,7 @@ c_16:
     End Sub
 
     Public Sub DR_hantei(ByVal Xa, ByVal keta_xa, ByRef pm_c)
-        Dim i, keta As Integer
+        Dim i As Integer
         Dim PI180(6000) As Long
 
         pm_c = "+"
@@ -101,7 +101,6 @@ c_16:
                     ' Ookiihou means Xa is the larger value.
                     PI180(0) = 1 : PI180(1) = 1 : PI180(2) = 5707
                     PI180(3) = 9632 : PI180(4) = 6794 : PI180(5) = 8966
-                    keta = 4
                     totalketa = keta_xa
                     Ookiihou(PI180, Xa, totalketa, i)
                     If i = 2 Then pm_c = "-" : Error_dame(6)
@@ -149,7 +148,6 @@ c_16:
         Dim hozon(6000) As Long
         Dim a_16(6000) As Long
         Dim less_more As String
-        Dim Zenkai(1) As Integer
 
         less_more = "less"
         yu_ketahosei = Yu_keta + 3
@@ -193,13 +191,13 @@ c_16:
     End Sub
 
     Public Sub Tan_cal(ByVal Xm, ByRef Xn, ByVal keta_xm, ByRef keta_xn, ByVal Yu_keta)
-        Dim keta_c, keta_s, yu_keta_h As Integer
+        Dim keta_c, keta_s As Integer
         Dim c_hozon(6000), c(6000) As Long
         Dim KAKUDO1 As String
 
         KAKUDO1 = "R"
         ' Extra guard digits are removed again before returning.
-        yu_keta_h = Yu_keta + 2 : Yu_keta = Yu_keta + 5
+        Yu_keta = Yu_keta + 5
         pm_c = "+"
         DR_hantei(Xm, keta_xm, pm_c)
         If pm_c = "-" Then Exit Sub

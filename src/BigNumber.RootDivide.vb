@@ -8,7 +8,6 @@ Partial Module BigNumber
 
         Dim Numb() As Long
         Dim Novn() As Long
-        Dim Novn_low() As Long
         Dim Novx() As Long
         Dim Norm() As Long
         Dim Norn() As Long
@@ -17,12 +16,11 @@ Partial Module BigNumber
         Dim Kouho, Amari As Long
         Dim NorxNovn(1) As Integer
         Dim Norn_keta As Integer
-        Dim digitN, digitXN_low, dNorn, hyouzi2 As Integer
+        Dim digitN, digitXN_low, dNorn As Integer
         Dim double_Yu As Double
         Dim double_suu As Double
-        Dim keta, keta_henkan, hyoujijouken, ketabun As Integer
+        Dim keta, hyoujijouken, ketabun As Integer
         ReDim Novn(6000)
-        ReDim Novn_low(6000)
         ReDim Numb(6000)
         ReDim Novx(6000)
         ReDim Norm(6000)
@@ -31,11 +29,10 @@ Partial Module BigNumber
         Init_c(Numc)
 
         Gyousuu = Yu_keta
-        keta_henkan = keta_na
         Yu = 0
 
         ' A zero group count or a zero leading group is rejected before any digit is computed.
-        If (keta_henkan = 0 Or Numa(1) = 0) Then
+        If (keta_na = 0 Or Numa(1) = 0) Then
             Error_dame(2)
             Exit Sub
         End If
@@ -155,8 +152,7 @@ Partial Module BigNumber
                 Norn(1) = Kouho
                 Norm(digitN) = Kouho
 
-                hyouzi2 = digitN
-                Jyouzan(Norm, Norn, Novx, hyouzi2, dNorn, digitXN_low)
+                Jyouzan(Norm, Norn, Novx, digitN, dNorn, digitXN_low)
 
                 totalketa = Novn(0)
 
@@ -217,24 +213,22 @@ Partial Module BigNumber
                          ByVal keta_na, ByVal keta_nb, ByRef keta_nc, _
                          ByVal Yu_keta)
 
-        Dim Moto_a() As Long
         Dim Quot() As Long
         Dim Quot_low() As Long
         Dim Tara() As Long
         Dim Quot_henkan() As Long
         Dim pm() As Long
         Dim NorxNovn() As Long
-        Dim row_henkan, i, Gyousuu, Yu As Integer
+        Dim i As Integer
         Dim Digit_MinusN As Integer
-        Dim Abs_naiyou, hikuno_keta As Long
+        Dim hikuno_keta As Long
         Dim Digit_pm As Integer
         Dim double_Hikuno As Double
-        Dim keta, keta_henkan, keta1, Ke As Integer
+        Dim keta1, Ke As Integer
         Dim keta_pm, Digit_pmN As Long
         Dim ketasuu As Integer
 
         ReDim pm(6000)
-        ReDim Moto_a(6000)
         ReDim Tara(6000)
         ReDim NorxNovn(1)
         ReDim Quot_low(6000)
@@ -250,39 +244,22 @@ Partial Module BigNumber
 
         Init_c(Numc)
 
-        Gyousuu = Num_keta
-        Yu = Yu_keta
-
-
-        For i = 1 To keta_na
-            Moto_a(i) = Numa(i)
-        Next i
-
-        For i = keta_na + 1 To Gyousuu
+        For i = keta_na + 1 To Num_keta
             Numa(i) = Nothing
-            Moto_a(i) = Nothing
         Next i
 
-        Moto_a(0) = Numa(0)
-
-        keta = keta_na
-        keta_henkan = keta_nb
-
-        Abs_naiyou = Moto_a(0) - Numb(0) + 1
-
-        row_henkan = Gyousuu
         ketasuu = 6
         ' The first reciprocal estimate uses up to three leading divisor groups, scaled by 10000
         ' per group; divisor 2 gives 5000.
         double_Hikuno = 1 / Numb(1) * 10000
 
-        If keta_henkan = 2 Then
+        If keta_nb = 2 Then
 
             double_Hikuno = 1 / (Numb(1) * 10000 + Numb(2)) * 10000 * 10000
 
         End If
 
-        If keta_henkan > 2 Then
+        If keta_nb > 2 Then
 
             double_Hikuno = 1 / ((Numb(1) * 10000 * 10000) + Numb(2) * 10000 + Numb(3)) * 10000 * 10000 * 10000
 
@@ -339,18 +316,18 @@ Partial Module BigNumber
             Syusoku_kakunin(pm, ketasuu, Digit_pmN, keta1)
 
             ' Stops once Syusoku_kakunin reports more settled groups than the requested precision.
-            If Yu < keta1 Then
+            If Yu_keta < keta1 Then
                 Exit For
             End If
 
         Next
 
-        ' If the reciprocal is not exact, it is limited to Yu + 1 + keta_na groups and the
-        ' quotient to Yu groups.
-        If pm_c <> "0" Then hikuno_keta = Yu + 1 + keta_na
+        ' If the reciprocal is not exact, it is limited to Yu_keta + 1 + keta_na groups
+        ' and the quotient to Yu_keta groups.
+        If pm_c <> "0" Then hikuno_keta = Yu_keta + 1 + keta_na
 
         Jyouzan(Numa, Tara, Numc, keta_na, hikuno_keta, keta_nc)
-        If pm_c <> "0" Then keta_nc = Yu
+        If pm_c <> "0" Then keta_nc = Yu_keta
 
 
     End Sub

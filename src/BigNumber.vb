@@ -97,7 +97,7 @@ Partial Module BigNumber
     Public Sub S_Ruijo(ByVal Xa As Object, ByVal Xb As Object, ByRef Xc As Object, _
                          ByVal keta_xa As Object, ByVal keta_xb As Object, ByRef keta_xc As Object, _
                          ByVal Yu_keta As Object)
-        Dim W(6000), WW(6000), kak_L, N As Long
+        Dim W(6000), WW(6000), N As Long
         Dim i, k, kak_La As Integer
         Dim Lc As Integer
 
@@ -116,7 +116,6 @@ Partial Module BigNumber
             Exit Sub
         End If
         i = 1
-        kak_L = 0
         WW(0) = 1 : WW(1) = 1 : kak_La = 1
         ' For N = 13, the inner loop squares a up to a^8 and folds it into WW, leaving N = 5; the
         ' next pass adds a^4, leaving N = 1; the final step multiplies by a, giving a^13.
