@@ -7,24 +7,24 @@ Partial Module BigNumber
 
 
         Dim Numb() As Long
-        Dim Novn() As Long
-        Dim Novx() As Long
-        Dim Norm() As Long
-        Dim Norn() As Long
-        Dim Gyotyou, Gyousuu, Yu, Joujougyousuu, Ouku As Integer
+        Dim Nokori() As Long
+        Dim Seki() As Long
+        Dim Nibai() As Long
+        Dim W() As Long
+        Dim Gyotyou, Gyousuu, Yu, Joujougyousuu, Tsugi As Integer
         Dim j As Integer
         Dim Kouho, Amari As Long
-        Dim NorxNovn(1) As Integer
-        Dim Norn_keta As Integer
-        Dim digitN, digitXN_low, dNorn As Integer
+        Dim ktc(1) As Integer
+        Dim keta_nokori As Integer
+        Dim digitN, keta_seki, keta_w As Integer
         Dim double_Yu As Double
         Dim double_suu As Double
         Dim keta, hyoujijouken, ketabun As Integer
-        ReDim Novn(6000)
+        ReDim Nokori(6000)
         ReDim Numb(6000)
-        ReDim Novx(6000)
-        ReDim Norm(6000)
-        ReDim Norn(6000)
+        ReDim Seki(6000)
+        ReDim Nibai(6000)
+        ReDim W(6000)
 
         Init_c(Numc)
 
@@ -50,12 +50,12 @@ Partial Module BigNumber
         If ((Joujougyousuu Mod 2 = 1) And (Numa(1) < 10)) Then
 
             Yu = 1
-            Novn(0) = 1
-            Novn(1) = 100
-            Norn_keta = 1
-            Jyouzan(Numa, Novn, Novx, keta_na, Norn_keta, digitXN_low)
+            Nokori(0) = 1
+            Nokori(1) = 100
+            keta_nokori = 1
+            Jyouzan(Numa, Nokori, Seki, keta_na, keta_nokori, keta_seki)
 
-            Val_copy(Novx, Numa, digitXN_low, keta_na)
+            Val_copy(Seki, Numa, keta_seki, keta_na)
             Numa(keta_na + 1) = Nothing
 
             Gyousuu = Gyousuu + 1
@@ -82,62 +82,62 @@ Partial Module BigNumber
 
         Numb(1) = Int(Math.Sqrt(double_Yu))
         keta = 1
-        ' Norm holds twice the root found so far and serves as the trial divisor, e.g. leading
-        ' group 12 gives root 3, remainder 3, Norm 6.
-        Norm(1) = Numb(1) * 2
+        ' Nibai holds twice the root found so far and serves as the trial divisor, e.g. leading
+        ' group 12 gives root 3, remainder 3, Nibai 6.
+        Nibai(1) = Numb(1) * 2
         digitN = 1
-        Norm(0) = 1
-        NorxNovn(0) = digitN
-        Ketaseiri(Norm, NorxNovn)
-        digitN = NorxNovn(0)
+        Nibai(0) = 1
+        ktc(0) = digitN
+        Ketaseiri(Nibai, ktc)
+        digitN = ktc(0)
 
         If (ketabun = 1) Then
-            Novn(1) = Numa(1) - Numb(1) * Numb(1)
-            Norn_keta = 1
-            Novn(0) = 1
+            Nokori(1) = Numa(1) - Numb(1) * Numb(1)
+            keta_nokori = 1
+            Nokori(0) = 1
         Else
             Amari = Numa(1) * 10000 + Numa(2) - Numb(1) * Numb(1)
-            Novn(1) = Int(Amari / 10000)
-            Novn(2) = Amari - Novn(1) * 10000
-            Norn_keta = 2
-            Novn(0) = 2
+            Nokori(1) = Int(Amari / 10000)
+            Nokori(2) = Amari - Nokori(1) * 10000
+            keta_nokori = 2
+            Nokori(0) = 2
         End If
 
-        NorxNovn(0) = Norn_keta
+        ktc(0) = keta_nokori
 
-        HashiSeiri(Novn, NorxNovn)
-        Norn_keta = NorxNovn(0)
+        HashiSeiri(Nokori, ktc)
+        keta_nokori = ktc(0)
 
         ' Index of the first input group not yet used: 2 after one group, 3 after two.
-        Ouku = 2 - ketabun + 1
+        Tsugi = 2 - ketabun + 1
 
         For Gyotyou = 1 To Gyousuu - 1
 
             ' Each pass brings down two input groups, because one four-digit root group consumes
             ' eight digits of the radicand.
-            Novn(Norn_keta + 1) = Numa(Ouku)
-            Novn(Norn_keta + 2) = Numa(Ouku + 1)
-            Norn_keta = Norn_keta + 2
-            Ouku = Ouku + 2
+            Nokori(keta_nokori + 1) = Numa(Tsugi)
+            Nokori(keta_nokori + 2) = Numa(Tsugi + 1)
+            keta_nokori = keta_nokori + 2
+            Tsugi = Tsugi + 2
 
-            Novn(0) = Novn(0) + 2
+            Nokori(0) = Nokori(0) + 2
 
             digitN = digitN + 1
-            Norm(0) = Norm(0) + 1
+            Nibai(0) = Nibai(0) + 1
 
-            double_Yu = Novn(1) * 10000 + Novn(2)
+            double_Yu = Nokori(1) * 10000 + Nokori(2)
 
-            If (Novn(0) > Norm(0)) Then
-                double_suu = Norm(1) * 10000 + Norm(2)
+            If (Nokori(0) > Nibai(0)) Then
+                double_suu = Nibai(1) * 10000 + Nibai(2)
                 Kouho = Int(double_Yu / double_suu * 10000)
             Else
-                double_suu = Norm(1) * 10000 + Norm(2)
+                double_suu = Nibai(1) * 10000 + Nibai(2)
                 Kouho = Int(double_Yu / double_suu)
             End If
 
-            NorxNovn(0) = Norn_keta
-            HashiSeiri(Novn, NorxNovn)
-            Norn_keta = NorxNovn(0)
+            ktc(0) = keta_nokori
+            HashiSeiri(Nokori, ktc)
+            keta_nokori = ktc(0)
 
             pm_c = ""
 
@@ -146,17 +146,17 @@ Partial Module BigNumber
             ' Ookiihou stops reporting 2.
             Do While hyoujijouken = 2
 
-                Norn(0) = 1
+                W(0) = 1
 
-                dNorn = 1
-                Norn(1) = Kouho
-                Norm(digitN) = Kouho
+                keta_w = 1
+                W(1) = Kouho
+                Nibai(digitN) = Kouho
 
-                Jyouzan(Norm, Norn, Novx, digitN, dNorn, digitXN_low)
+                Jyouzan(Nibai, W, Seki, digitN, keta_w, keta_seki)
 
-                totalketa = Novn(0)
+                totalketa = Nokori(0)
 
-                Ookiihou(Novn, Novx, totalketa, hyoujijouken)
+                Ookiihou(Nokori, Seki, totalketa, hyoujijouken)
 
                 Kouho = Kouho - 1
 
@@ -166,40 +166,40 @@ Partial Module BigNumber
             ' last tested.
             Kouho = Kouho + 1
 
-            Gensan(Novn, Novx, Norn, Norn_keta, digitXN_low, dNorn, pm_c)
+            Gensan(Nokori, Seki, W, keta_nokori, keta_seki, keta_w, pm_c)
 
             ' Stops early when the remainder is zero, enough groups are produced and the new group
             ' is zero.
             If pm_c = "0" And keta * 2 >= keta_na And Kouho = 0 Then Exit For
 
-            For j = 0 To Norn_keta
-                Novn(j) = Norn(j)
+            For j = 0 To keta_nokori
+                Nokori(j) = W(j)
             Next j
 
             keta = keta + 1
             Numb(keta) = Kouho
 
-            NorxNovn(0) = Norn_keta
-            HashiSeiri(Novn, NorxNovn)
-            Norn_keta = NorxNovn(0)
+            ktc(0) = keta_nokori
+            HashiSeiri(Nokori, ktc)
+            keta_nokori = ktc(0)
 
-            ' The accepted group already sits in Norm(digitN); adding it again doubles it, and
+            ' The accepted group already sits in Nibai(digitN); adding it again doubles it, and
             ' Ketaseiri2 carries any overflow.
-            Norm(digitN) = Norm(digitN) + Kouho
-            NorxNovn(0) = digitN
-            Ketaseiri2(Norm, NorxNovn)
-            digitN = NorxNovn(0)
+            Nibai(digitN) = Nibai(digitN) + Kouho
+            ktc(0) = digitN
+            Ketaseiri2(Nibai, ktc)
+            digitN = ktc(0)
         Next
 
-        NorxNovn(0) = keta
-        Ketaseiri(Numb, NorxNovn)
-        keta = NorxNovn(0)
+        ktc(0) = keta
+        Ketaseiri(Numb, ktc)
+        keta = ktc(0)
         If Yu = 1 Then
-            Novn(0) = 0
-            Novn(1) = 1000
-            Norn_keta = 1
-            Jyouzan(Numb, Novn, Novx, keta, Norn_keta, digitXN_low)
-            Val_copy(Novx, Numc, digitXN_low, keta_nc)
+            Nokori(0) = 0
+            Nokori(1) = 1000
+            keta_nokori = 1
+            Jyouzan(Numb, Nokori, Seki, keta, keta_nokori, keta_seki)
+            Val_copy(Seki, Numc, keta_seki, keta_nc)
         Else
             Val_copy(Numb, Numc, keta, keta_nc)
 
@@ -214,24 +214,24 @@ Partial Module BigNumber
                          ByVal Yu_keta)
 
         Dim Quot() As Long
-        Dim Quot_low() As Long
-        Dim Tara() As Long
+        Dim Gosa() As Long
+        Dim Gyaku() As Long
         Dim Quot_henkan() As Long
         Dim pm() As Long
-        Dim NorxNovn() As Long
+        Dim ktc() As Long
         Dim i As Integer
         Dim Digit_MinusN As Integer
-        Dim hikuno_keta As Long
+        Dim keta_gyaku As Long
         Dim Digit_pm As Integer
-        Dim double_Hikuno As Double
+        Dim double_gyaku As Double
         Dim keta1, Ke As Integer
-        Dim keta_pm, Digit_pmN As Long
+        Dim keta_gosa, Digit_pmN As Long
         Dim ketasuu As Integer
 
         ReDim pm(6000)
-        ReDim Tara(6000)
-        ReDim NorxNovn(1)
-        ReDim Quot_low(6000)
+        ReDim Gyaku(6000)
+        ReDim ktc(1)
+        ReDim Gosa(6000)
         ReDim Quot(6000)
         ReDim Quot_henkan(6000)
 
@@ -251,47 +251,47 @@ Partial Module BigNumber
         ketasuu = 6
         ' The first reciprocal estimate uses up to three leading divisor groups, scaled by 10000
         ' per group; divisor 2 gives 5000.
-        double_Hikuno = 1 / Numb(1) * 10000
+        double_gyaku = 1 / Numb(1) * 10000
 
         If keta_nb = 2 Then
 
-            double_Hikuno = 1 / (Numb(1) * 10000 + Numb(2)) * 10000 * 10000
+            double_gyaku = 1 / (Numb(1) * 10000 + Numb(2)) * 10000 * 10000
 
         End If
 
         If keta_nb > 2 Then
 
-            double_Hikuno = 1 / ((Numb(1) * 10000 * 10000) + Numb(2) * 10000 + Numb(3)) * 10000 * 10000 * 10000
+            double_gyaku = 1 / ((Numb(1) * 10000 * 10000) + Numb(2) * 10000 + Numb(3)) * 10000 * 10000 * 10000
 
         End If
 
-        double_Hikuno = Str(double_Hikuno)
-        Goketa_henkan(double_Hikuno, Tara, hikuno_keta)
+        double_gyaku = Str(double_gyaku)
+        Goketa_henkan(double_gyaku, Gyaku, keta_gyaku)
         ' The reciprocal's exponent is the negated divisor exponent plus one.
-        Tara(0) = 1 - Numb(0)
+        Gyaku(0) = 1 - Numb(0)
         pm_c = ""
 
         For Ke = 1 To 30
 
             ' With e = 1 - t*b, the steps below form 1 + e + e*e and multiply t by it, tripling
             ' the correct digits per pass; a zero e means t is exact.
-            Jyouzan(Tara, Numb, Quot, hikuno_keta, keta_nb, Digit_pm)
+            Jyouzan(Gyaku, Numb, Quot, keta_gyaku, keta_nb, Digit_pm)
 
             If Digit_pm > Yu_keta Then Digit_pm = Digit_pm + 2
 
             pm(0) = 1 : pm(1) = 1
             Digit_pmN = 1
 
-            Gensan(pm, Quot, Quot_low, Digit_pmN, Digit_pm, keta_pm, pm_c)
+            Gensan(pm, Quot, Gosa, Digit_pmN, Digit_pm, keta_gosa, pm_c)
 
 
             If pm_c = "0" Then Exit For
 
-            NorxNovn(0) = keta_pm
-            HashiSeiri(Quot_low, NorxNovn)
-            keta_pm = NorxNovn(0)
+            ktc(0) = keta_gosa
+            HashiSeiri(Gosa, ktc)
+            keta_gosa = ktc(0)
 
-            Jyouzan(Quot_low, Quot_low, Quot_henkan, keta_pm, keta_pm, Digit_MinusN)
+            Jyouzan(Gosa, Gosa, Quot_henkan, keta_gosa, keta_gosa, Digit_MinusN)
             If Digit_MinusN > Yu_keta Then Digit_MinusN = Digit_MinusN + 2
 
             pm(0) = 1 : pm(1) = 1
@@ -302,16 +302,16 @@ Partial Module BigNumber
             ' A negative e makes the e term a subtraction.
             If pm_c = "-" Then
                 pm_c = ""
-                Gensan(Quot, Quot_low, pm, Digit_pm, keta_pm, Digit_pmN, pm_c)
+                Gensan(Quot, Gosa, pm, Digit_pm, keta_gosa, Digit_pmN, pm_c)
             Else
-                Kasan(Quot, Quot_low, pm, Digit_pm, keta_pm, Digit_pmN)
+                Kasan(Quot, Gosa, pm, Digit_pm, keta_gosa, Digit_pmN)
             End If
 
-            Jyouzan(pm, Tara, Quot_henkan, Digit_pmN, hikuno_keta, Digit_MinusN)
+            Jyouzan(pm, Gyaku, Quot_henkan, Digit_pmN, keta_gyaku, Digit_MinusN)
 
             If Digit_MinusN > Yu_keta Then Digit_MinusN = Digit_MinusN + 2
 
-            Val_copy(Quot_henkan, Tara, Digit_MinusN, hikuno_keta)
+            Val_copy(Quot_henkan, Gyaku, Digit_MinusN, keta_gyaku)
 
             Syusoku_kakunin(pm, ketasuu, Digit_pmN, keta1)
 
@@ -324,9 +324,9 @@ Partial Module BigNumber
 
         ' If the reciprocal is not exact, it is limited to Yu_keta + 1 + keta_na groups
         ' and the quotient to Yu_keta groups.
-        If pm_c <> "0" Then hikuno_keta = Yu_keta + 1 + keta_na
+        If pm_c <> "0" Then keta_gyaku = Yu_keta + 1 + keta_na
 
-        Jyouzan(Numa, Tara, Numc, keta_na, hikuno_keta, keta_nc)
+        Jyouzan(Numa, Gyaku, Numc, keta_na, keta_gyaku, keta_nc)
         If pm_c <> "0" Then keta_nc = Yu_keta
 
 
