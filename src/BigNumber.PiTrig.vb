@@ -224,7 +224,7 @@ c_16:
 
     Public Sub Sin_cal(ByVal Xa, ByRef Xm, ByVal keta_xa, ByRef keta_xm, ByVal Yu_keta, ByVal SorC)
         Dim nx, keta_hozon, keta_atai, mika_tyouhen As Integer
-        Dim yu_ketahosei, n, k, kotae, fugo, sc_flag, serf_sin_cos(1) As Integer
+        Dim yu_ketahosei, n, k, keta_a1, ofset, sc_flag, ktc(1) As Integer
         Dim a2(6000), mika(6000) As Long
         Dim keta_mika As Integer
         Dim a_4(6000), a1(6000) As Long
@@ -257,7 +257,7 @@ c_16:
         End If
         ' The series terms x^3/3!, x^5/5! (sine) or x^2/2!, x^4/4! (cosine) have signs -, +, -...
         ' The sign comes from k being even or odd.
-        k = 2 : fugo = 0 : kotae = 1
+        k = 2 : ofset = 0 : keta_a1 = 1
         a1(0) = 1
         Do
             Jyouzan(mika, Xa, a2, keta_mika, keta_xa, keta_hozon)
@@ -270,7 +270,7 @@ c_16:
             For n = nx To 2 Step -1
                 'kakeruto eno bunno bun wo eru
                 a1(1) = n
-                FastDevide(a2, a1, a_4, keta_hozon, kotae, mika_tyouhen, yu_ketahosei)
+                FastDevide(a2, a1, a_4, keta_hozon, keta_a1, mika_tyouhen, yu_ketahosei)
                 Val_copy(a_4, a2, mika_tyouhen, keta_hozon)
             Next
             ' A term of the sum's own sign adds to its size; any other is taken away, and the sum
@@ -282,9 +282,9 @@ c_16:
                 If pm_c = "-" Then wa_fugo = If(wa_fugo = "+", "-", "+")
             End If
             '  c<<0 nara  kuriage wo toru
-            serf_sin_cos(0) = keta_xm
-            HashiSeiri(Xm, serf_sin_cos) : keta_xm = serf_sin_cos(0)
-            Syusoku_kakunin(a_4, fugo, mika_tyouhen, keta_atai)
+            ktc(0) = keta_xm
+            HashiSeiri(Xm, ktc) : keta_xm = ktc(0)
+            Syusoku_kakunin(a_4, ofset, mika_tyouhen, keta_atai)
             ' The loop stops once the term's magnitude falls below the guarded precision.
             If keta_atai >= yu_ketahosei Then Exit Do
             k = k + 1
