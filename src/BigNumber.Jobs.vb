@@ -19,7 +19,7 @@ Module BigNumber
     Public Sub Junnretsu()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         ' Yu_keta is set only after Sakippo, so Kaijou_keisan always runs with Yu_keta equal to
         ' Num_keta, whatever Sakippo left in it.
@@ -31,13 +31,13 @@ Module BigNumber
         Sokutei(1)
         Kaijou_keisan(Numa, Numb, Numc, keta_na, keta_nb, keta_nc, Yu_keta)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
 
     End Sub
     Public Sub Comb()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Sakippo(Numa, Numb, keta_na, keta_nb, Yu_keta)
 
@@ -45,13 +45,13 @@ Module BigNumber
         Sokutei(1)
         Combination(Numa, Numb, Numc, keta_na, keta_nb, keta_nc, Yu_keta)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
 
     End Sub
     Public Sub Taisu()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         ' These locals hide the module's keta_nc and Numc, so this result never reaches the module
         ' fields. Numc(6000) holds 6001 elements, indices 0 to 6000.
@@ -63,12 +63,12 @@ Module BigNumber
         Sokutei(1)
         e_x(Numa, Numc, keta_na, keta_nc, Yu_keta)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub Logarizum()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Dim keta_nc As Integer
         Dim Numc(6000) As Long
@@ -78,12 +78,12 @@ Module BigNumber
         Sokutei(1)
         Log_cal(Numa, Numc, keta_na, keta_nc, Yu_keta, pm_c)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub sin_L()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Dim keta_nc As Integer
         Dim Numc(6000) As Long
@@ -93,12 +93,12 @@ Module BigNumber
         Sokutei(1)
         Sin_cal(Numa, Numc, keta_na, keta_nc, Yu_keta, "S")
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub cos_L()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Dim keta_nc As Integer
         Dim Numc(6000) As Long
@@ -108,12 +108,12 @@ Module BigNumber
         Sokutei(1)
         Sin_cal(Numa, Numc, keta_na, keta_nc, Yu_keta, "C")
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub tan_L()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Dim keta_nc As Integer
         Dim Numc(6000) As Long
@@ -123,12 +123,12 @@ Module BigNumber
         Sokutei(1)
         Tan_cal(Numa, Numc, keta_na, keta_nc, Yu_keta)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub arctan_L()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Dim keta_nc As Integer
         Dim Numc(6000) As Long
@@ -138,32 +138,32 @@ Module BigNumber
         Sokutei(1)
         arctan_cal(Numa, Numc, keta_na, keta_nc, Yu_keta)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
     End Sub
     Public Sub Ruijo()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Sakippo(Numa, Numb, keta_na, keta_nb, Yu_keta)
 
         Sokutei(1)
         Ruijo_cal(Numa, Numb, Numc, keta_na, keta_nb, keta_nc, Yu_keta, pm_c)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
 
     End Sub
     Public Sub J_taisu()
 
         Num_keta = 2505 '第一、二変数の桁数の代入
-        Dim Num_keta_T As String = "" '第三変数の結果を一時的に保存
+        Dim Mojiretsu As String = "" '第三変数の結果を一時的に保存
 
         Sakippo(Numa, Numb, keta_na, keta_nb, Yu_keta)
 
         Sokutei(1)
         Jouyou_taisu(Numa, Numb, Numc, keta_na, keta_nb, keta_nc, Yu_keta, pm_c)
         Sokutei(2)
-        Kekka_hyouji(Numc, keta_nc, 1, Num_keta_T)
+        Kekka_hyouji(Numc, keta_nc, 1, Mojiretsu)
 
     End Sub
 
